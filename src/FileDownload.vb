@@ -138,6 +138,9 @@ Public Class FileDownload
         Dim objFileStream As FileStream = Nothing
         Dim objStream As Stream = Nothing
         Dim Speedtimer As System.Windows.Forms.Timer = Nothing
+        ' A reused instance (the form keeps one) starts without the last run's count and result.
+        _TargetSize = 0
+        ReturnValue = False
 
         Try
             ' Nothing is downloaded without both a source and a destination, but DownloadCompleted
@@ -174,7 +177,6 @@ Public Class FileDownload
 
             If _UserName.Length > 0 Then
                 Dim objCRedential As New NetworkCredential(_UserName, _Password)
-                objCRedential.Domain = objRequest.RequestUri.Host.ToLower
                 objRequest.Credentials = objCRedential
             End If
 
@@ -313,6 +315,7 @@ Public Class FileDownload
         objRequest.UserAgent = "Mozilla/4.0 (compatible; MSIE 6.0; Windows NT 5.1; .NET CLR 2.0.50727;)"
         objResponse = objRequest.GetResponse()
         Dim s() As String = objResponse.Headers.GetValues("Content-Length")
+        objResponse.Close()
 
         ' Unlike GetFilename, request failures are not caught here and reach the caller.
         Return s(0)
@@ -338,6 +341,7 @@ Public Class FileDownload
 
             'Reads how the server wants the file to be called.
             Filename = GetLastPathSegment(Regex.Match(If(objResponse.Headers.Item("Content-disposition"), String.Empty), "(?<=\bfilename=)\b.*").ToString())
+            objResponse.Close()
             If Filename <> String.Empty Then
                 Return Filename
             Else
