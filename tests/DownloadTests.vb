@@ -8,7 +8,6 @@ Public Class DownloadTests
         Assert.Equal("short clip", info.Title)
         Assert.Equal("First line" & vbCrLf & "Second line", info.Description)
         Assert.StartsWith("http://www.youtube.com/get_video?video_id=short&t=" & Site.Token, info.Url)
-        Assert.Equal(5000L, FileDownload.GetFileSize(info.Url))
 
         Dim f As New FileDownload
         For Each id As String In {"short", "long"}

@@ -73,6 +73,17 @@ Public Class FileDownloadTests
         End Using
     End Sub
 
+    ' Each call closes its response: more calls than the two connections allowed to one server.
+    <Fact>
+    Public Sub GetFilenameAnswersRepeatedCalls()
+        Using server As New TestServer(Sub(context)
+                                       End Sub)
+            For i As Integer = 1 To 3
+                Assert.Equal("movie.flv", FileDownload.GetFilename(server.Url & "movie.flv"))
+            Next
+        End Using
+    End Sub
+
     <Fact>
     Public Sub GetFilenameGivesATempFileWhenTheRequestFails()
         Dim sName As String = FileDownload.GetFilename("http://127.0.0.1:1/movie.flv")
