@@ -71,12 +71,16 @@ Friend Module Served
             _Listener.Prefixes.Add(Url)
             _Listener.Start()
             Dim thrServe As New Thread(Sub()
-                                           While _Listener.IsListening
-                                               Dim context As HttpListenerContext = _Listener.GetContext()
-                                               Interlocked.Increment(Requests)
-                                               answer(context)
-                                               context.Response.Close()
-                                           End While
+                                           Try
+                                               Do
+                                                   Dim context As HttpListenerContext = _Listener.GetContext()
+                                                   Interlocked.Increment(Requests)
+                                                   answer(context)
+                                                   context.Response.Close()
+                                               Loop
+                                           Catch ex As Exception When Not _Listener.IsListening
+                                               ' Dispose closed the listener.
+                                           End Try
                                        End Sub)
             thrServe.IsBackground = True
             thrServe.Start()

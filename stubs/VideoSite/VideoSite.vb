@@ -90,8 +90,12 @@ Public Class VideoSite
     Private Shared Sub Reply(ByVal stream As Stream, ByVal sStatus As String, ByVal sType As String, ByVal body() As Byte, ByVal sHeaders As String)
         Dim head As String = "HTTP/1.1 " & sStatus & vbCrLf & "Content-Type: " & sType & vbCrLf &
             "Content-Length: " & body.Length & vbCrLf & sHeaders & "Connection: close" & vbCrLf & vbCrLf
-        stream.Write(Encoding.ASCII.GetBytes(head), 0, head.Length)
-        stream.Write(body, 0, body.Length)
+        Try
+            stream.Write(Encoding.ASCII.GetBytes(head), 0, head.Length)
+            stream.Write(body, 0, body.Length)
+        Catch ex As IOException
+            ' The client hung up, as a paused download does.
+        End Try
     End Sub
 
 End Class
