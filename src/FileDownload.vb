@@ -80,7 +80,7 @@ Public Class FileDownload
             Return _Abort
         End Get
         Set(ByVal Value As Boolean)
-            _Abort = True
+            _Abort = Value
         End Set
     End Property
 
@@ -166,7 +166,7 @@ Public Class FileDownload
                     _TargetSize = info.Length
                     ' Asks the server for bytes from the current local length onward, so the file
                     ' continues where the last run stopped.
-                    objRequest.AddRange(CInt(info.Length))
+                    objRequest.AddRange(info.Length)
                 End If
             End If
 
@@ -186,11 +186,11 @@ Public Class FileDownload
 
             ' When bytes are already on disk and the response has no Content-Range header, the
             ' server did not send a partial range. Nothing is written and the download reports
-            ' success.
+            ' failure.
             If objResponse.Headers.ToString.Contains("Content-Range") = False And _TargetSize <> 0 Then
 
                 ' Wenn Server Teil anbietet wird 206 anstelle von 200 erkannt
-                ReturnValue = True
+                ReturnValue = False
                 Exit Try
 
             End If
@@ -198,8 +198,9 @@ Public Class FileDownload
             Dim s() As String = objResponse.Headers.GetValues("Content-Length")
             ' When resuming, Content-Length counts only the remaining bytes, so the local length
             ' is added back. For example, 400 bytes on disk plus a Content-Length of 600 gives
-            ' 1000.
-            _SourceSize = _TargetSize + s(0)
+            ' 1000. A response without Content-Length (chunked) leaves the size 0, unknown, so
+            ' the download ends when the stream does.
+            If s Is Nothing Then _SourceSize = 0 Else _SourceSize = _TargetSize + s(0)
 
             objStream = objResponse.GetResponseStream()
 
@@ -218,6 +219,7 @@ Public Class FileDownload
             Speedtimer = New System.Windows.Forms.Timer
             AddHandler Speedtimer.Tick, AddressOf Timer1_Tick
             Speedtimer.Interval = 1000
+            _time_before = Now
             Speedtimer.Enabled = True
 
             Do While True
@@ -317,7 +319,9 @@ Public Class FileDownload
         Dim s() As String = objResponse.Headers.GetValues("Content-Length")
         objResponse.Close()
 
-        ' Unlike GetFilename, request failures are not caught here and reach the caller.
+        ' Unlike GetFilename, request failures are not caught here and reach the caller. Without
+        ' Content-Length (a chunked response) the size is unknown: 0.
+        If s Is Nothing Then Return 0
         Return s(0)
 
     End Function
@@ -340,7 +344,7 @@ Public Class FileDownload
             'Content-Disposition	attachment;filename="1232060.flv"
 
             'Reads how the server wants the file to be called.
-            Filename = GetLastPathSegment(Regex.Match(If(objResponse.Headers.Item("Content-disposition"), String.Empty), "(?<=\bfilename=)\b.*").ToString())
+            Filename = GetLastPathSegment(Regex.Match(If(objResponse.Headers.Item("Content-disposition"), String.Empty), "(?<=\bfilename=""?)\b[^""]*").ToString())
             objResponse.Close()
             If Filename <> String.Empty Then
                 Return Filename
@@ -386,9 +390,9 @@ Public Class FileDownload
 
             RaiseEvent Size(_SourceSize)
             RaiseEvent Received(_TargetSize)
-            ' For example, 250 of 1000 bytes gives 25. Errors while raising these events show a
-            ' message box instead of ending the download.
-            RaiseEvent Progress((_TargetSize * 100) / _SourceSize)
+            ' For example, 250 of 1000 bytes gives 25; an unknown size (0) gives no progress.
+            ' Errors while raising these events show a message box instead of ending the download.
+            If _SourceSize > 0 Then RaiseEvent Progress((_TargetSize * 100) / _SourceSize)
 
         Catch ex As Exception
 

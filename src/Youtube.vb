@@ -20,9 +20,9 @@ Public Class Youtube
             Dim _token As String = (Regex.Match(strVideoId, ("\b(?<=watch_fullscreen).*\b(?<=title)")).ToString)
             _token.Replace("?video_id=", "")
             file.Url = "http://www.youtube.com/get_video?" & _token.Replace("?video_id=", "video_id=")
-            ' Lowercasing first lets the "youtube - " prefix be removed whatever its casing on the
-            ' page.
-            file.Title = (Regex.Match(strVideoId, "(?<=<(title)>).*(?=<\/\1>)").ToString.ToLower.Replace("youtube - ", ""))
+            ' The "youtube - " prefix is removed whatever its casing on the page; the title keeps
+            ' its own.
+            file.Title = Regex.Replace(Regex.Match(strVideoId, "(?<=<(title)>).*(?=<\/\1>)").ToString, "youtube - ", "", RegexOptions.IgnoreCase)
             file.Description = (Regex.Match(strVideoId, "(?<=span\sid=" & quote & "vidDescRemain" & quote & ">).*\b(?<=/span)\b").ToString.Replace("</span", "").Replace("<br/>", Chr(13) & Chr(10)).Replace("<br>", Chr(13) & Chr(10)))
             Return file
         Catch ex As Exception

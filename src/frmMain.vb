@@ -65,6 +65,11 @@ Public Class frmMain
 
 
         Application.DoEvents()
+        ' A failed download leaves nothing to convert.
+        If Not bSuccess Then
+            strStatus = "Download failed!"
+            Exit Sub
+        End If
         strStatus = "Converting to MPEG!"
 
         Dim p As New Process
@@ -72,8 +77,8 @@ Public Class frmMain
         Dim strinfo As String
         Dim strquote As String = Chr(34)
         ' Paths are quoted so spaces survive. The dialog's DefaultExt is avi, so the .avi suffix
-        ' is swapped for .mpeg to match the encoder output.
-        strinfo = "-i " & strquote & f.DestinationFile & strquote & " -ac 2 -ab 128 -acodec mp3 -b 500 " & strquote & strSaveFile.Replace(".avi", ".mpeg") & strquote
+        ' at the end of the name is swapped for .mpeg to match the encoder output.
+        strinfo = "-i " & strquote & f.DestinationFile & strquote & " -ac 2 -ab 128 -acodec mp3 -b 500 " & strquote & System.Text.RegularExpressions.Regex.Replace(strSaveFile, "\.avi$", ".mpeg") & strquote
 
 
         p.StartInfo.FileName = Application.StartupPath & "\ffmpeg.exe"
@@ -82,12 +87,13 @@ Public Class frmMain
         p.StartInfo.UseShellExecute = False
         p.StartInfo.CreateNoWindow = True
 
-        p.Start()
-
         ' Exited is raised only when EnableRaisingEvents is True, and it fires on a worker thread,
-        ' so status goes through strStatus instead of the label.
+        ' so status goes through strStatus instead of the label. Both are set before Start, so a
+        ' quick exit is not missed.
         p.EnableRaisingEvents = True
         AddHandler p.Exited, AddressOf FinishedVideoConvertion
+
+        p.Start()
 
     End Sub
 

@@ -5,7 +5,7 @@ Public Class DownloadTests
     <Fact>
     Public Sub FormDownloadsTwoVideosInARow()
         Dim info As Youtube.FileInfo = New Youtube().FindFlv("http://www.youtube.com/watch?v=short")
-        Assert.Equal("short clip", info.Title)
+        Assert.Equal("Short clip", info.Title)
         Assert.Equal("First line" & vbCrLf & "Second line", info.Description)
         Assert.StartsWith("http://www.youtube.com/get_video?video_id=short&t=" & Site.Token, info.Url)
 

@@ -29,16 +29,31 @@ Public Class FileDownloadTests
         Dim stopped As Long = New FileInfo(f.DestinationFile).Length
         Assert.InRange(stopped, 1, whole.Length - 1)
 
+        ' Pause = False clears a pause and does not stop the download.
+        AddHandler f.Progress, Sub(iProgress) f.Pause = False
         Assert.True(Finish(f))
         Assert.Equal(whole, File.ReadAllBytes(f.DestinationFile))
     End Sub
 
     <Fact>
-    Public Sub AServerThatIgnoresTheRangeWritesNothing()
+    Public Sub AServerThatIgnoresTheRangeWritesNothingAndFails()
         Using server As New TestServer(Sub(context) TestServer.Send(context, Bytes(3000)))
             Dim f As New FileDownload(server.Url & "clip.flv", Destination(Bytes(1000)))
-            Assert.True(Finish(f))
+            Assert.False(Finish(f))
             Assert.Equal(Bytes(1000), File.ReadAllBytes(f.DestinationFile))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AChunkedResponseWithoutSizeIsDownloadedWhole()
+        Using server As New TestServer(Sub(context)
+                                           context.Response.SendChunked = True
+                                           context.Response.OutputStream.Write(Bytes(3000), 0, 3000)
+                                       End Sub)
+            Assert.Equal(0L, FileDownload.GetFileSize(server.Url & "clip.flv"))
+            Dim f As New FileDownload(server.Url & "clip.flv", Destination({}))
+            Assert.True(Finish(f))
+            Assert.Equal(Bytes(3000), File.ReadAllBytes(f.DestinationFile))
         End Using
     End Sub
 
@@ -62,6 +77,7 @@ Public Class FileDownloadTests
 
     <Theory>
     <InlineData("attachment;filename=clip.flv", "clip.flv")>
+    <InlineData("attachment;filename=""clip.flv""", "clip.flv")>
     <InlineData("attachment;filename=C:\videos\clip.flv", "clip.flv")>
     <InlineData("attachment;filename=videos/..", "movie.flv")>
     <InlineData("", "movie.flv")>

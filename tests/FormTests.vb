@@ -7,6 +7,16 @@ Public Class FormTests
         End Using
     End Sub
 
+    ' The form's handler of DownloadCompleted(False), here with no source, converts nothing.
+    <Fact>
+    Public Sub AFailedDownloadIsNotConverted()
+        Using form As New frmMain
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+            CType(GetType(frmMain).GetProperty("f", flags).GetValue(form), FileDownload).Download()
+            Assert.Equal("Download failed!", GetType(frmMain).GetField("strStatus", flags).GetValue(form))
+        End Using
+    End Sub
+
     <Theory>
     <InlineData(1023, "1023 Bytes")>
     <InlineData(1024, "1.00 KB")>
