@@ -14,16 +14,15 @@ Public Class Youtube
         Try
             Dim client As New WebClient
             Dim quote As String = Chr(34)
-            Dim strVideoId As String
-            strVideoId = client.DownloadString(strUrl)
+            Dim strPage As String
+            strPage = client.DownloadString(strUrl)
             ' With no match the token is empty, so Url becomes only the base address.
-            Dim _token As String = (Regex.Match(strVideoId, ("\b(?<=watch_fullscreen).*\b(?<=title)")).ToString)
-            _token.Replace("?video_id=", "")
+            Dim _token As String = (Regex.Match(strPage, ("\b(?<=watch_fullscreen).*\b(?<=title)")).ToString)
             file.Url = "http://www.youtube.com/get_video?" & _token.Replace("?video_id=", "video_id=")
             ' The "youtube - " prefix is removed whatever its casing on the page; the title keeps
             ' its own.
-            file.Title = Regex.Replace(Regex.Match(strVideoId, "(?<=<(title)>).*(?=<\/\1>)").ToString, "youtube - ", "", RegexOptions.IgnoreCase)
-            file.Description = (Regex.Match(strVideoId, "(?<=span\sid=" & quote & "vidDescRemain" & quote & ">).*\b(?<=/span)\b").ToString.Replace("</span", "").Replace("<br/>", Chr(13) & Chr(10)).Replace("<br>", Chr(13) & Chr(10)))
+            file.Title = Regex.Replace(Regex.Match(strPage, "(?<=<(title)>).*(?=<\/\1>)").ToString, "youtube - ", "", RegexOptions.IgnoreCase)
+            file.Description = (Regex.Match(strPage, "(?<=span\sid=" & quote & "vidDescRemain" & quote & ">).*\b(?<=/span)\b").ToString.Replace("</span", "").Replace("<br/>", Chr(13) & Chr(10)).Replace("<br>", Chr(13) & Chr(10)))
             Return file
         Catch ex As Exception
             MsgBox(ex.ToString)
