@@ -19,7 +19,7 @@ Public Class frmMain
         End If
 
         Dim strFilename As String
-        Dim YainfO As Youtube.FileInfo
+        Dim YTInfo As Youtube.FileInfo
         Dim YT As New Youtube
 
 
@@ -41,18 +41,18 @@ Public Class frmMain
 
             Application.DoEvents()
 
-            YainfO = YT.FindFlv(txtURL.Text)
+            YTInfo = YT.FindFlv(txtURL.Text)
 
-            lblDesc.Text = YainfO.Description
-            lblFile.Text = YainfO.Title
-            lblSize.Text = SetBytes(FileDownload.GetFileSize(YainfO.Url))
+            lblDesc.Text = YTInfo.Description
+            lblFile.Text = YTInfo.Title
+            lblSize.Text = SetBytes(FileDownload.GetFileSize(YTInfo.Url))
             strStatus = "Preparing Download!"
 
             If Not System.IO.Directory.Exists(Application.StartupPath & "\temp") Then
                 System.IO.Directory.CreateDirectory(Application.StartupPath & "\temp")
             End If
 
-            f.SourceUrl = YainfO.Url
+            f.SourceUrl = YTInfo.Url
             f.DestinationFile = Application.StartupPath & "\temp\" & strFilename & ".flv"
             f.Start()
 
