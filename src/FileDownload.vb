@@ -88,7 +88,7 @@ Public Class FileDownload
 
 #Region " Methods"
 
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Speedtimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         Try
 
@@ -217,7 +217,7 @@ Public Class FileDownload
             Dim buf(_Buffer) As Byte
 
             Speedtimer = New System.Windows.Forms.Timer
-            AddHandler Speedtimer.Tick, AddressOf Timer1_Tick
+            AddHandler Speedtimer.Tick, AddressOf Speedtimer_Tick
             Speedtimer.Interval = 1000
             _time_before = Now
             Speedtimer.Enabled = True
